@@ -213,7 +213,7 @@ Public Class cEncryption
                     Dim decryptor As New CryptoStream(memStream, rm.CreateDecryptor(rijndaelKey, IV), CryptoStreamMode.Read)
 
                     'Read the contents from the memory stream
-                    decryptor.Read(buffer, 0, buffer.Length)
+                    decryptor.CopyTo(New MemoryStream(buffer))
 
                     'Flush the decoded value from the memory stream
                     decryptor.FlushFinalBlock()

@@ -133,6 +133,17 @@ Public Class SettingsTests
     End Sub
 
     <Fact>
+    Public Sub Rijndael_ValueOfSeveralBlocksComesBackWhole()
+        Const value As String = "a value long enough to span two blocks, and then a third"
+        Settings.WriteEncrypted("k", value, cEncryption.Type.Rijndael)
+        Assert.Equal(value, CStr(Settings.ReadEncrypted("k", cEncryption.Type.Rijndael)))
+        Settings.EditEncrypted("k", value & "!", cEncryption.Type.Rijndael)
+        Assert.Equal(value & "!", CStr(Settings.ReadEncrypted("k", cEncryption.Type.Rijndael)))
+        Dim enc As cEncryption = CallersEncryption()
+        Assert.Equal(value, enc.Decrypt(enc.Encrypt(value, cEncryption.Type.Rijndael), cEncryption.Type.Rijndael))
+    End Sub
+
+    <Fact>
     Public Sub DeleteAll_EmptiesTheFile()
         Settings.Write("a", "1")
         Assert.True(Settings.DeleteAll())
