@@ -206,7 +206,7 @@ Public Class Settings
             Dim lines As New List(Of String)
             Using sr As New StreamReader(SaveLoc)
                 While sr.Peek() <> -1
-                    If sr.ReadLine().StartsWith(SearchString) Then
+                    If sr.ReadLine().Split(Convert.ToChar("|"))(0) = SearchString Then
                         sr.Close()
                         Return True
                     End If
@@ -241,7 +241,7 @@ Public Class Settings
             Dim lines As New List(Of String)
             Using sr As New StreamReader(SaveLoc)
                 While sr.Peek() <> -1
-                    If sr.ReadLine().StartsWith(SearchString) Then
+                    If sr.ReadLine().Split(Convert.ToChar("|"))(0) = SearchString Then
                         sr.Close()
                         Return True
                     End If

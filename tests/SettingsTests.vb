@@ -91,6 +91,15 @@ Public Class SettingsTests
     End Sub
 
     <Fact>
+    Public Sub Exists_MatchesTheWholeNameOnly()
+        File.WriteAllLines(FilePath, {"gamma|three"})
+        Assert.True(Settings.Exists("gamma"))
+        Assert.False(Settings.Exists("gam"))
+        Assert.True(Settings.Exists(New SettingObject("gamma"), Nothing))
+        Assert.False(Settings.Exists(New SettingObject("gam"), Nothing))
+    End Sub
+
+    <Fact>
     Public Sub Delete_ByNameObjectAndList()
         File.WriteAllLines(FilePath, {"a|1", "b|2", "c|3", "d|4", "e|5"})
         Settings.Delete("a")
