@@ -215,10 +215,6 @@ Public Class cEncryption
                     'Read the contents from the memory stream
                     decryptor.CopyTo(New MemoryStream(buffer))
 
-                    'Flush the decoded value from the memory stream
-                    decryptor.FlushFinalBlock()
-
-
                     'Close the memory stream
                     memStream.Close()
 
@@ -226,6 +222,7 @@ Public Class cEncryption
                     decryptor.Close()
 
                 Catch ex As Exception
+                    Throw New Exception(ex.Message, ex.InnerException)
                 End Try
 
                 'remove the extra nulls m_characters in the decoded string

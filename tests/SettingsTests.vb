@@ -150,6 +150,8 @@ Public Class SettingsTests
         Assert.Equal(value & "!", CStr(Settings.ReadEncrypted("k", cEncryption.Type.Rijndael)))
         Dim enc As cEncryption = CallersEncryption()
         Assert.Equal(value, enc.Decrypt(enc.Encrypt(value, cEncryption.Type.Rijndael), cEncryption.Type.Rijndael))
+        Dim otherKey As New cEncryption(Nothing, Nothing, Nothing, Nothing, "another key")
+        Assert.Throws(Of Exception)(Function() otherKey.Decrypt(enc.Encrypt(value, cEncryption.Type.Rijndael), cEncryption.Type.Rijndael))
     End Sub
 
     <Fact>
