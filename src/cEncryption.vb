@@ -114,7 +114,7 @@ Public Class cEncryption
 
                 ' Remove NULLS if they exist and Convert string to byte array 
                 DecryptedValue = StripNullCharacters((DecryptedValue))
-                Dim unencryptedByteArray() As Byte = System.Text.Encoding.ASCII.GetBytes(DecryptedValue.ToCharArray)
+                Dim unencryptedByteArray() As Byte = utf8.GetBytes(DecryptedValue.ToCharArray)
 
                 Dim strKeyLength As Integer
                 strKeyLength = Rijndael_key.Length
@@ -226,7 +226,7 @@ Public Class cEncryption
                 End Try
 
                 'remove the extra nulls m_characters in the decoded string
-                Return StripNullCharacters((System.Text.Encoding.ASCII.GetString(buffer)))
+                Return StripNullCharacters((utf8.GetString(buffer)))
 
             Case Else
                 Return Nothing

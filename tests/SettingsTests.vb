@@ -176,6 +176,7 @@ Public Class SettingsTests
         Dim cipher As String = enc.Encrypt("some text", type)
         Assert.NotEqual("some text", cipher)
         Assert.Equal("some text", enc.Decrypt(cipher, type))
+        Assert.Equal("café", enc.Decrypt(enc.Encrypt("café", type), type))
     End Sub
 
     <Fact>
