@@ -277,7 +277,7 @@ Public Class cEncryption
 
         Do Until lPos = 0
 
-            lPos = InStr(lPos, vstrStringWithNulls, vbNullChar)
+            lPos = InStr(lPos, vstrStringWithOutNulls, vbNullChar)
 
             If lPos > 0 Then
                 vstrStringWithOutNulls = Left$(vstrStringWithOutNulls, _
