@@ -270,7 +270,7 @@ Public Class Settings
             End Using
             For Each line As String In lines
                 If line.Split(Convert.ToChar("|"))(0) = SettingName Then
-                    Dim settingval As String = line.Split(Convert.ToChar("|"))(1)
+                    Dim settingval As String = line.Split(Convert.ToChar("|"), 2)(1)
                     Return settingval
                 End If
             Next
@@ -297,7 +297,7 @@ Public Class Settings
             End Using
             For Each line As String In lines
                 If line.Split(Convert.ToChar("|"))(0) = Setting.Name Then
-                    Dim settingval As String = line.Split(Convert.ToChar("|"))(1)
+                    Dim settingval As String = line.Split(Convert.ToChar("|"), 2)(1)
                     Return settingval
                 End If
             Next
@@ -328,7 +328,7 @@ Public Class Settings
             For Each Setting As SettingObject In SettingList
                 For Each line As String In lines
                     If line.Split(Convert.ToChar("|"))(0) = Setting.Name Then
-                        value = line.Split(Convert.ToChar("|"))(1)
+                        value = line.Split(Convert.ToChar("|"), 2)(1)
                         Setting.Value = value
                     End If
                 Next
@@ -344,6 +344,7 @@ Public Class Settings
     ''' </summary>
     ''' <returns>The entire database as a list in the form of SettingObjects.</returns>
     Public Overloads Shared Function ReadAll() As List(Of SettingObject)
+        CheckLibSetup()
         Try
             Dim value As String
             Dim item As SettingObject
@@ -351,7 +352,7 @@ Public Class Settings
             Using sr As New StreamReader(SaveLoc)
                 While sr.Peek() <> -1
                     value = sr.ReadLine()
-                    item = New SettingObject(value.Split(Convert.ToChar("|"))(0), value.Split(Convert.ToChar("|"))(1))
+                    item = New SettingObject(value.Split(Convert.ToChar("|"))(0), value.Split(Convert.ToChar("|"), 2)(1))
                     sl.Add(item)
                 End While
                 sr.Close()
