@@ -203,7 +203,6 @@ Public Class Settings
                 SearchString = Encryption.Encrypt(SettingName, cEncryption.Type.TripleDES)
         End Select
         Try
-            Dim lines As New List(Of String)
             Using sr As New StreamReader(SaveLoc)
                 While sr.Peek() <> -1
                     If sr.ReadLine().Split(Convert.ToChar("|"))(0) = SearchString Then
@@ -238,7 +237,6 @@ Public Class Settings
                 SearchString = Encryption.Encrypt(Setting.Name, cEncryption.Type.TripleDES)
         End Select
         Try
-            Dim lines As New List(Of String)
             Using sr As New StreamReader(SaveLoc)
                 While sr.Peek() <> -1
                     If sr.ReadLine().Split(Convert.ToChar("|"))(0) = SearchString Then
@@ -270,8 +268,7 @@ Public Class Settings
             End Using
             For Each line As String In lines
                 If line.Split(Convert.ToChar("|"))(0) = SettingName Then
-                    Dim settingval As String = line.Split(Convert.ToChar("|"), 2)(1)
-                    Return settingval
+                    Return line.Split(Convert.ToChar("|"), 2)(1)
                 End If
             Next
             Return False
@@ -297,8 +294,7 @@ Public Class Settings
             End Using
             For Each line As String In lines
                 If line.Split(Convert.ToChar("|"))(0) = Setting.Name Then
-                    Dim settingval As String = line.Split(Convert.ToChar("|"), 2)(1)
-                    Return settingval
+                    Return line.Split(Convert.ToChar("|"), 2)(1)
                 End If
             Next
             Return False
@@ -316,8 +312,6 @@ Public Class Settings
     Public Overloads Shared Function Read(ByRef SettingList As List(Of SettingObject)) As Object
         CheckLibSetup()
         Try
-            Dim value As String
-            Dim foundlist As New List(Of SettingObject)
             Dim lines As New List(Of String)
             Using sr As New StreamReader(SaveLoc)
                 While sr.Peek() <> -1
@@ -328,8 +322,7 @@ Public Class Settings
             For Each Setting As SettingObject In SettingList
                 For Each line As String In lines
                     If line.Split(Convert.ToChar("|"))(0) = Setting.Name Then
-                        value = line.Split(Convert.ToChar("|"), 2)(1)
-                        Setting.Value = value
+                        Setting.Value = line.Split(Convert.ToChar("|"), 2)(1)
                     End If
                 Next
             Next
