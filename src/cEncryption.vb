@@ -92,7 +92,7 @@ Public Class cEncryption
     Public Function Encrypt(ByVal text As String, ByVal EncryptionType As Type) As String
         Select Case EncryptionType
             Case SettingsLib.cEncryption.Type.TripleDES
-                Dim input As Byte() = (utf8.GetBytes(text))
+                Dim input As Byte() = utf8.GetBytes(text)
                 Dim output As Byte() = Transform(input, TripleDES.CreateEncryptor(TripleDES_key, TripleDES_iv))
                 Return Convert.ToBase64String(output)
             Case SettingsLib.cEncryption.Type.DES
@@ -113,8 +113,8 @@ Public Class cEncryption
                 Dim memStream As New MemoryStream
 
                 ' Remove NULLS if they exist and Convert string to byte array 
-                DecryptedValue = StripNullCharacters((DecryptedValue))
-                Dim unencryptedByteArray() As Byte = utf8.GetBytes(DecryptedValue.ToCharArray)
+                DecryptedValue = StripNullCharacters(DecryptedValue)
+                Dim unencryptedByteArray() As Byte = utf8.GetBytes(DecryptedValue)
 
                 Dim strKeyLength As Integer
                 strKeyLength = Rijndael_key.Length
@@ -130,7 +130,7 @@ Public Class cEncryption
                     Rijndael_key = Rijndael_key & StrDup(sPad, "X")
                 End If
 
-                Dim rijndaelKey() As Byte = System.Text.Encoding.ASCII.GetBytes(Rijndael_key.ToCharArray)
+                Dim rijndaelKey() As Byte = System.Text.Encoding.ASCII.GetBytes(Rijndael_key)
 
                 Dim RijndaelCipher As New Security.Cryptography.RijndaelManaged
 
@@ -174,9 +174,9 @@ Public Class cEncryption
     Public Function Decrypt(ByVal text As String, ByVal EncryptionType As Type) As String
         Select Case EncryptionType
             Case SettingsLib.cEncryption.Type.TripleDES
-                Dim temp As Byte() = Convert.FromBase64String(text)
-                Dim b As Byte() = Transform(temp, TripleDES.CreateDecryptor(TripleDES_key, TripleDES_iv))
-                Return (utf8.GetString(b))
+                Dim input As Byte() = Convert.FromBase64String(text)
+                Dim output As Byte() = Transform(input, TripleDES.CreateDecryptor(TripleDES_key, TripleDES_iv))
+                Return utf8.GetString(output)
             Case SettingsLib.cEncryption.Type.DES
                 Dim input As Byte() = Convert.FromBase64String(text)
                 Dim output As Byte() = Transform(input, DES.CreateDecryptor(DES_key, DES_iv))
@@ -184,8 +184,7 @@ Public Class cEncryption
             Case SettingsLib.cEncryption.Type.Rijndael
                 'Define the byte array to hold the initialization vector
                 Dim IV() As Byte = {121, 241, 10, 1, 132, 74, 11, 39, 255, 91, 45, 78, 14, 211, 22, 62}
-                Dim rm As New RijndaelManaged
-                Dim text2 As String = String.Empty
+                Dim RijndaelCipher As New RijndaelManaged
 
                 Dim encrypted() As Byte
                 encrypted = Convert.FromBase64String(text)
@@ -202,15 +201,15 @@ Public Class cEncryption
                     Rijndael_key = Rijndael_key & StrDup(sPad, "X")
                 End If
 
-                Dim rijndaelKey() As Byte = System.Text.Encoding.ASCII.GetBytes(Rijndael_key.ToCharArray)
+                Dim rijndaelKey() As Byte = System.Text.Encoding.ASCII.GetBytes(Rijndael_key)
 
-                Dim buffer((encrypted.Length)) As Byte
+                Dim buffer(encrypted.Length) As Byte
                 Dim memStream As New MemoryStream(encrypted)
 
                 Try
 
                     'Create the decryptor
-                    Dim decryptor As New CryptoStream(memStream, rm.CreateDecryptor(rijndaelKey, IV), CryptoStreamMode.Read)
+                    Dim decryptor As New CryptoStream(memStream, RijndaelCipher.CreateDecryptor(rijndaelKey, IV), CryptoStreamMode.Read)
 
                     'Read the contents from the memory stream
                     decryptor.CopyTo(New MemoryStream(buffer))
@@ -225,8 +224,8 @@ Public Class cEncryption
                     Throw New Exception(ex.Message, ex.InnerException)
                 End Try
 
-                'remove the extra nulls m_characters in the decoded string
-                Return StripNullCharacters((utf8.GetString(buffer)))
+                'remove the extra null characters in the decoded string
+                Return StripNullCharacters(utf8.GetString(buffer))
 
             Case Else
                 Return Nothing
@@ -244,7 +243,6 @@ Public Class cEncryption
     ''' <returns>Transform Byte Array output</returns>
     Private Function Transform(ByVal input As Byte(), ByVal CryptoTransform As ICryptoTransform) As Byte()
         'create the necessary streams
-        Dim output As Byte()
         Dim memStream As New MemoryStream()
         Dim cryptStream As CryptoStream
         cryptStream = New CryptoStream(memStream, CryptoTransform, CryptoStreamMode.Write)
@@ -253,15 +251,14 @@ Public Class cEncryption
         cryptStream.FlushFinalBlock()
         'Read the transformed bytes from the memory stream.
         memStream.Position = 0
-        Dim outp(CInt(memStream.Length - 1)) As Byte
-        memStream.Read(outp, 0, outp.Length)
+        Dim output(CInt(memStream.Length - 1)) As Byte
+        memStream.Read(output, 0, output.Length)
 
         'release resources
         memStream.Close()
 
         cryptStream.Close()
 
-        output = outp
         Return output
     End Function
 
