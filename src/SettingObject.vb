@@ -1,5 +1,3 @@
-Imports System.Security.Cryptography
-
 ''' <summary>
 ''' Class to define a setting with its name and value
 ''' </summary>
